@@ -62,13 +62,18 @@ Public Class FormMainTests
         Return shown
     End Function
 
+    ' Mono's message box draws its text: it is read from the box's own field.
     Private Function Message(ByVal item As ToolStripMenuItem) As String
         Dim box As Form = Dialog(item)
         Return box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
     End Function
 
+    Private Sub Choose(ByVal port As String)
+        Ports.First(Function(p) p.Text = port).PerformClick()
+    End Sub
+
     Private Sub Connect()
-        Ports.First(Function(p) p.Text = "/dev/ttyUSB0").PerformClick()
+        Choose("/dev/ttyUSB0")
         Assert.Null(Dialog(Form.mnConnect))
     End Sub
 
@@ -165,11 +170,11 @@ Public Class FormMainTests
     Public Sub ConnectWhereItCannotWorkSaysWhy()
         Try
             Link("/dev/ttyUSB8", "/nonexistent")
-            Ports.First(Function(p) p.Text = "/dev/ttyUSB8").PerformClick()
+            Choose("/dev/ttyUSB8")
             Assert.StartsWith("Error opening /dev/ttyUSB8", Message(Form.mnConnect))
             ' a pseudo-terminal master: it opens, and nothing answers
             Link("/dev/ttyUSB9", "/dev/ptmx")
-            Ports.First(Function(p) p.Text = "/dev/ttyUSB9").PerformClick()
+            Choose("/dev/ttyUSB9")
             Assert.Equal("No valid interface connected on port /dev/ttyUSB9", Message(Form.mnConnect))
             Assert.False(Form.SerialPort1.IsOpen)
             Assert.Equal("&Connect", Form.mnConnect.Text)
