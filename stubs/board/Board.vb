@@ -55,13 +55,13 @@ Module Board
 
         Dim command(0) As Byte
         Do
-            If read(Master, command, New IntPtr(1)) <> New IntPtr(1) Then
+            Dim count As IntPtr = read(Master, command, New IntPtr(1))
+            Interlocked.Increment(Generation)
+            If count <> New IntPtr(1) Then
                 ' The port is closed: the stream stops and the next Connect finds the board as new.
-                Interlocked.Increment(Generation)
                 Thread.Sleep(100)
                 Continue Do
             End If
-            Interlocked.Increment(Generation)
             Select Case Chr(command(0))
                 Case "F"c : Send("BGDCI" & vbNullChar)
                 Case "I"c : Send("Caliper interface stand-in" & vbNullChar)
