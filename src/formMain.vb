@@ -95,6 +95,7 @@ Public Class formMain
 
         Dim Test As String
         Dim isCaliper As Boolean
+        Dim Deadline As Date
 
         ' The mode is chosen from the caption, so these strings must match the ones set below
         ' exactly.
@@ -162,9 +163,11 @@ Public Class formMain
             '-------------
             RXBuffer = ""
             SerialPort1.Write("I")
-            ' This returns only once the DataReceived handler has stored a chunk ending in NUL.
-            ' Every reply read this way is NUL-terminated.
-            While Not RXBuffer.EndsWith(Chr(0))
+            ' Each reply read this way is NUL-terminated: it is awaited until the buffer ends in
+            ' NUL or for 600 ms, and what has arrived by then is used.
+            Deadline = Now.AddMilliseconds(600)
+            While Not RXBuffer.EndsWith(Chr(0)) And Now < Deadline
+                System.Threading.Thread.Sleep(10)
             End While
             GlobalVars.CaliperInfo = RXBuffer.Replace(Chr(0), "") & vbCrLf
 
@@ -172,19 +175,25 @@ Public Class formMain
 
             RXBuffer = ""
             SerialPort1.Write("F")
-            While Not RXBuffer.EndsWith(Chr(0))
+            Deadline = Now.AddMilliseconds(600)
+            While Not RXBuffer.EndsWith(Chr(0)) And Now < Deadline
+                System.Threading.Thread.Sleep(10)
             End While
             GlobalVars.CaliperInfo = GlobalVars.CaliperInfo & PurgeString(RXBuffer)
 
             RXBuffer = ""
             SerialPort1.Write("V")
-            While Not RXBuffer.EndsWith(Chr(0))
+            Deadline = Now.AddMilliseconds(600)
+            While Not RXBuffer.EndsWith(Chr(0)) And Now < Deadline
+                System.Threading.Thread.Sleep(10)
             End While
             GlobalVars.CaliperInfo = GlobalVars.CaliperInfo & "-" & PurgeString(RXBuffer) & vbCrLf
 
             RXBuffer = ""
             SerialPort1.Write("B")
-            While Not RXBuffer.EndsWith(Chr(0))
+            Deadline = Now.AddMilliseconds(600)
+            While Not RXBuffer.EndsWith(Chr(0)) And Now < Deadline
+                System.Threading.Thread.Sleep(10)
             End While
             Test = PurgeString(RXBuffer)
             GlobalVars.CaliperInfo = GlobalVars.CaliperInfo & "Board: " & PurgeString(RXBuffer)
@@ -192,7 +201,9 @@ Public Class formMain
 
             RXBuffer = ""
             SerialPort1.Write("C")
-            While Not RXBuffer.EndsWith(Chr(0))
+            Deadline = Now.AddMilliseconds(600)
+            While Not RXBuffer.EndsWith(Chr(0)) And Now < Deadline
+                System.Threading.Thread.Sleep(10)
             End While
 
             ' Cleared so the first tick sees an empty first line and shows nothing until a
@@ -238,10 +249,10 @@ Public Class formMain
     'when data arrives to pc, readed and stored in RXBuffer string
     Private Sub SerialPort1_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles SerialPort1.DataReceived
         Try
-            ' Each chunk replaces the buffer instead of being appended. The reply waits and the
-            ' timer therefore only ever see the latest chunk. This handler runs on the port's
-            ' worker thread.
-            RXBuffer = SerialPort1.ReadExisting()
+            ' Each chunk is appended, so a reply or line split across several events arrives
+            ' whole. While measuring, the lines complete up to the last CR are dropped first, so
+            ' the buffer holds the latest line. This handler runs on the port's worker thread.
+            RXBuffer = If(Measuring, RXBuffer.Substring(RXBuffer.LastIndexOf(Chr(13)) + 1), RXBuffer) & SerialPort1.ReadExisting()
         Catch ex As Exception
 
         End Try
@@ -257,7 +268,8 @@ Public Class formMain
 
         Dim thisUM As UM
 
-        If Measuring = True And RXB_sx.Length > 0 Then
+        ' A line is shown only once its CR has arrived.
+        If Measuring = True And RXB_sx.Length > 0 And RXBuffer.Contains(vbCr) Then
 
             ' Units are searched in the whole buffer, not just the first line. With no match
             ' thisUM stays auto (0), and the value is shown without suffix or conversion.

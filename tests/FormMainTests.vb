@@ -1,18 +1,21 @@
 ' formMain as the program creates it, driven through its menus, with the board stand-in
-' (stubs/board, sending 10mm and 1.25inch) on /dev/ttyUSB0 and the modem-line shim preloaded:
-' the README's test command builds both.
+' (stubs/board, sending 10mm and 1.25inch, each reply and line in two pieces) on /dev/ttyUSB0
+' and the modem-line shim preloaded: the README's test command builds both.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class BoardFixture
     Implements IDisposable
 
-    Private ReadOnly Board As Process
+    Private ReadOnly Board As Process = Start("/dev/ttyUSB0 10mm 1.25inch")
 
-    Public Sub New()
-        File.Delete("/dev/ttyUSB0")
-        Board = Process.Start("dotnet", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/board/bin/Debug/net10.0/board.dll") & " 10mm 1.25inch")
-        SpinWait.SpinUntil(Function() File.Exists("/dev/ttyUSB0"), 20000)
-    End Sub
+    ' Starts a board stand-in on the port given first, and waits for the port.
+    Public Shared Function Start(ByVal arguments As String) As Process
+        Dim port As String = arguments.Split(" "c)(0)
+        File.Delete(port)
+        Dim board As Process = Process.Start("dotnet", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/board/bin/Debug/net10.0/board.dll") & " " & arguments)
+        SpinWait.SpinUntil(Function() File.Exists(port), 20000)
+        Return board
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Board.Kill()
@@ -151,6 +154,19 @@ Public Class FormMainTests
         Assert.False(Form.mnCom.Enabled)
         Assert.False(Form.mnRefreshCom.Enabled)
         Assert.Equal("Caliper interface stand-in" & vbCrLf & "Firmware version: BGDCI-1.0" & vbCrLf & "Board: Stand-in board", CType(Dialog(Form.mnAbout), formAbout).lbInfo.Text)
+        ' a board that leaves I unanswered: its wait ends, and the rest is read
+        Form.mnConnect.PerformClick()
+        Dim silent As Process = BoardFixture.Start("/dev/ttyUSB6 --silent=I 5mm")
+        Try
+            Form.mnRefreshCom.PerformClick()
+            Choose("/dev/ttyUSB6")
+            Assert.Null(Dialog(Form.mnConnect))
+            Assert.Equal(vbCrLf & "Firmware version: BGDCI-1.0" & vbCrLf & "Board: Stand-in board", CType(Dialog(Form.mnAbout), formAbout).lbInfo.Text)
+            Assert.True(Shows("5mm"))
+        Finally
+            silent.Kill()
+            File.Delete("/dev/ttyUSB6")
+        End Try
     End Sub
 
     <Fact>

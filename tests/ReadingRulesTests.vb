@@ -34,8 +34,10 @@ Public Class ReadingRulesTests
         Assert.Equal("2.5inch", Reading("2.5 IN" & vbCrLf, formMain.UM.auto))
         Assert.Equal("5.00", Reading("5.00" & vbCrLf, formMain.UM.auto))
         Assert.Equal("ERR", Reading("ERR" & vbCrLf, formMain.UM.auto))
-        ' nothing is shown for an empty first line, or when not measuring
+        ' nothing is shown for an empty first line, a line whose CR has not arrived, or when not
+        ' measuring
         Assert.Equal("not connected", Reading(vbCrLf & "5mm" & vbCrLf, formMain.UM.auto))
+        Assert.Equal("not connected", Reading(vbLf & "12.3", formMain.UM.auto))
         Assert.Equal("not connected", Reading("5mm" & vbCrLf, formMain.UM.auto, False))
     End Sub
 

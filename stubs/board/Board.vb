@@ -3,7 +3,9 @@
 ' program's one-byte commands: F the interface id, I an info text, V a version, B a board name
 ' and C an acknowledgement, then a stream of the measurements given on the command line, one
 ' line every 200 ms. Another command byte, or the program closing the port, stops the stream.
-' Run as root: dotnet board.dll [/dev/ttyUSB0] 12.34mm 0.4860inch
+' Each reply and line goes out in two pieces 120 ms apart, as a serial line may deliver it, and
+' commands named by --silent= are left unanswered, as by a board that lacks them.
+' Run as root: dotnet board.dll [/dev/ttyUSB0] [--silent=I] 12.34mm 0.4860inch
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Threading
@@ -38,8 +40,13 @@ Module Board
             link = args(0)
             args = args.Skip(1).ToArray()
         End If
+        Dim silent As String = ""
+        If args.Length > 0 AndAlso args(0).StartsWith("--silent=") Then
+            silent = args(0).Substring(9)
+            args = args.Skip(1).ToArray()
+        End If
         If args.Length = 0 Then
-            Console.Error.WriteLine("usage: board [port path] measure...   e.g. board 12.34mm 0.4860inch")
+            Console.Error.WriteLine("usage: board [port path] [--silent=commands] measure...   e.g. board 12.34mm 0.4860inch")
             Return 2
         End If
         Measures = args
@@ -62,6 +69,7 @@ Module Board
                 Thread.Sleep(100)
                 Continue Do
             End If
+            If silent.Contains(Chr(command(0))) Then Continue Do
             Select Case Chr(command(0))
                 Case "F"c : Send("BGDCI" & vbNullChar)
                 Case "I"c : Send("Caliper interface stand-in" & vbNullChar)
@@ -88,7 +96,10 @@ Module Board
 
     Private Sub Send(ByVal text As String)
         Dim bytes As Byte() = System.Text.Encoding.ASCII.GetBytes(text)
-        write(Master, bytes, New IntPtr(bytes.Length))
+        Dim half As Integer = bytes.Length \ 2
+        write(Master, bytes, New IntPtr(half))
+        Thread.Sleep(120)
+        write(Master, bytes.Skip(half).ToArray(), New IntPtr(bytes.Length - half))
     End Sub
 
 End Module
