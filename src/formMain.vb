@@ -45,7 +45,7 @@ Public Class formMain
                 thisTSM.CheckOnClick = True
                 AddHandler thisTSM.Click, AddressOf TSM_Com_Click
             Next
-            Dim TSM As New ToolStripMenuItem
+            Dim TSM As ToolStripMenuItem
             ' The last port listed is preselected, and stCom.Text follows it because Connect opens
             ' that name.
             TSM = mnCom.DropDownItems.Item(array.Count - 1)
@@ -293,7 +293,7 @@ Public Class formMain
                         RXB_sx = RXB_sx & "mm"
                     End If
 
-                    lbMeasure.Text = RXB_sx.ToString()
+                    lbMeasure.Text = RXB_sx
 
                 ElseIf SelectedUM = UM.mm Then
 
@@ -319,7 +319,7 @@ Public Class formMain
 
             End If
 
-            lbMeasure.Text = RXB_sx.ToString()
+            lbMeasure.Text = RXB_sx
 
         End If
 
